@@ -12,6 +12,7 @@ Public Module Variables
     Public _ScanForUpdates As Boolean = False
     Public _SplashScreen As Boolean = False
     Public _Presentation As String = ""
+    Public _ProgramName As String = ""
 
     'Screen Saver State
     Public _EndOnMouse As Boolean
