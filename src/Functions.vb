@@ -8,11 +8,9 @@ Public Module Functions
             Dim map As New ExeConfigurationFileMap
             map.ExeConfigFilename = configfile
             Dim myConfiguration As System.Configuration.Configuration = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None)
-            Dim collectionName As String = ""
-            collectionName = "userSettings/ValneRio.MessagePoint.MP30.My.MySettings"
+            Dim collectionName As String = "userSettings/ValneRio.MessagePoint.MP30.My.MySettings"
             If collectionName <> "" Then
                 Dim settings As ClientSettingsSection = CType(myConfiguration.GetSection(collectionName), ClientSettingsSection)
-                Dim SelectedValue As String = settings.Settings.Get([Key]).Value.ValueXml.InnerText
                 If settings.Settings.Get([Key]) Is Nothing Then
                     Return Nothing
                 Else
