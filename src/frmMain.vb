@@ -131,8 +131,6 @@ Partial Public Class frmMain
 					_PPLIB.Logging.LogMessageToFile($"Ending {MP.ProgramName}")
 					End
 				Case "/s"
-					Dim blnCore As Boolean
-
 					With _PPLIB.Subscriptions
 						_PPLIB.Logging.LogMessageToFile($"Unique computer key: {_PPLIB.Licensing.ComputerKeyV2}")
 						' The subscription is checked only when a product code is set and the copy
@@ -165,13 +163,12 @@ Partial Public Class frmMain
 					_HK = New clsKeyboardHook
 					_HK.StartListen()
 					Me.tmrMouseMove.Enabled = True
-					blnCore = True
 
 					' Get data
-					If blnCore Then MP.Presentation = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "Presentation", "")
-					If blnCore Then MP.EndOnKeyboard = CBool(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "EndOnKeyboard", True))
-					If blnCore Then MP.EndOnMouse = CBool(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "EndOnMouse", True))
-					If blnCore Then MP.StartMode = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "StartMode", MessagePoint.enumStartMode.AsProcess)
+					MP.Presentation = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "Presentation", "")
+					MP.EndOnKeyboard = CBool(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "EndOnKeyboard", True))
+					MP.EndOnMouse = CBool(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "EndOnMouse", True))
+					MP.StartMode = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\" & MP.ProgramCompany & "\" & MP.ProgramName & "\", "StartMode", MessagePoint.enumStartMode.AsProcess)
 
 					' The registry values read above remain only when the shared file exists but
 					' lacks that key. StartMode is always replaced.
