@@ -45,7 +45,7 @@ Partial Public Class frmMain
 					CommandLine = CommandLine.Substring(0, 2)
 				End If
 
-				_PPLIB.Logging.LogMessageToFile($"Starting {MP.ProgramName} with arguments {CommandLine.ToString}")
+				_PPLIB.Logging.LogMessageToFile($"Starting {MP.ProgramName} with arguments {CommandLine}")
 			End If
 
 			' "/s" falls back to the settings dialog ("/c") when neither the user settings nor the
