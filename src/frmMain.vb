@@ -51,20 +51,20 @@ Partial Public Class frmMain
 			' "/s" falls back to the settings dialog ("/c") when neither the user settings nor the
 			' shared configuration file names a presentation.
 			If CommandLine = "/s" Or CommandLine = "/S" Then
-				Dim blnShowDialogOnAsSingleOnly As Boolean
-				blnShowDialogOnAsSingleOnly = True
+				Dim blnShowOptions As Boolean
+				blnShowOptions = True
 
 				If My.Settings.Presentation <> "" Then
-					blnShowDialogOnAsSingleOnly = False
+					blnShowOptions = False
 				Else
 					If IO.File.Exists(GlobalConfiguration) Then
 						If ReadAppSetting(GlobalConfiguration, "Presentation") <> "" Then
-							blnShowDialogOnAsSingleOnly = False
+							blnShowOptions = False
 						End If
 					End If
 				End If
 
-				If blnShowDialogOnAsSingleOnly Then
+				If blnShowOptions Then
 					CommandLine = "/c"
 				End If
 			End If
